@@ -11,7 +11,7 @@ Partial Public Class ReporteObras
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
 
-    Private login As login = New RVirtual.Classes.login
+    Private login As RVirtual.Classes.login = New RVirtual.Classes.login
     Private permissoes As New RVirtual.Classes.Permissoes
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
