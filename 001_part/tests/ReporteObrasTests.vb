@@ -26,6 +26,11 @@ Public Class ReporteObrasTests
         Return Abrir("LoginPage.aspx", "txtNumero", numero, "btnEntrar", "Entrar")
     End Function
 
+    Private Sub AbrirGrelha(numero As String)
+        Entrar(numero)
+        Abrir("reporteobras.aspx")
+    End Sub
+
     ' Confirmar on the grid's first row with that phase chosen.
     Private Function Confirmar(fase As String) As HttpResponseMessage
         Return Abrir("reporteobras.aspx", "grdDados$ctl02$dropFases", fase, "grdDados$ctl02$btnConfirmar", "Confirmar")
@@ -73,15 +78,13 @@ Public Class ReporteObrasTests
 
     <Fact>
     Public Sub GrelhaListaAsObrasDoEmpregadoOuAsAbertas()
-        Entrar("1")
-        Abrir("reporteobras.aspx")
+        AbrirGrelha("1")
         Assert.Contains("<td> 5 - Sede</td><td>101</td><td>Port&#227;o da f&#225;brica</td><td>SERR</td><td>Serralharia</td>", pagina)
         Assert.Contains("<td>" & Format(Now, "dd-MM-yyyy HH:"), pagina)
         Assert.Contains("<td>102</td>", pagina)
         Assert.Contains("Page$2", pagina)
         ' Employee 2 has no PessoalObras: the work orders with Situacao <= 1, which fit on one page.
-        Entrar("2")
-        Abrir("reporteobras.aspx")
+        AbrirGrelha("2")
         Assert.Contains("<td>101</td>", pagina)
         Assert.Contains("<td>102</td>", pagina)
         Assert.DoesNotContain("Page$2", pagina)
@@ -89,8 +92,7 @@ Public Class ReporteObrasTests
 
     <Fact>
     Public Sub PaginaSeguinte()
-        Entrar("1")
-        Abrir("reporteobras.aspx")
+        AbrirGrelha("1")
         Abrir("reporteobras.aspx", "__EVENTTARGET", "grdDados", "__EVENTARGUMENT", "Page$2")
         Assert.Contains("<td>103</td>", pagina)
         Assert.DoesNotContain("<td>101</td>", pagina)
@@ -98,8 +100,7 @@ Public Class ReporteObrasTests
 
     <Fact>
     Public Sub FasesOrdenadasSobAFasePai()
-        Entrar("1")
-        Abrir("reporteobras.aspx")
+        AbrirGrelha("1")
         Dim fases = Regex.Matches(pagina, "<option value=""\d"">([^<]+)</option>").Cast(Of Match).Take(3).Select(Function(m) m.Groups(1).Value)
         Assert.Equal({"1-Corte", "3-Corte a laser", "2-Soldadura"}, fases)
     End Sub
@@ -107,8 +108,7 @@ Public Class ReporteObrasTests
     <Fact>
     Public Sub ConfirmarAbreUmaEntradaEFechaAAnterior()
         AbrirEntradaDoEmpregado2(102, 2, Now.AddDays(-1))
-        Entrar("2")
-        Abrir("reporteobras.aspx")
+        AbrirGrelha("2")
         Dim grelha = pagina
         Dim inicio = Date.ParseExact(Regex.Match(pagina, "\d\d-\d\d-\d{4} \d\d:\d\d").Value, "dd-MM-yyyy HH:mm", Nothing)
         Assert.Equal("/LoginPage.aspx", Confirmar("3").Headers.Location.OriginalString)
@@ -125,8 +125,7 @@ Public Class ReporteObrasTests
     <Fact>
     Public Sub AMesmaObraEFaseJaAbertaHojeDaUmaMensagem()
         AbrirEntradaDoEmpregado2(101, 3, Today)
-        Entrar("2")
-        Abrir("reporteobras.aspx")
+        AbrirGrelha("2")
         Assert.Equal(HttpStatusCode.OK, Confirmar("3").StatusCode)
         Assert.Contains("Já se encontra a trabalhar nesta Obra. Indicar outra obra ou tarefa.", pagina)
         Assert.Equal(1, EntradasDoEmpregado2().Count)
@@ -136,8 +135,7 @@ Public Class ReporteObrasTests
     Public Sub SemObrasDaUmaMensagem()
         Sql("UPDATE Obras SET Situacao = Situacao + 10")
         Try
-            Entrar("2")
-            Abrir("reporteobras.aspx")
+            AbrirGrelha("2")
             Assert.Contains("(Não existem Ordens de Trabalho configuradas)", pagina)
         Finally
             Sql("UPDATE Obras SET Situacao = Situacao - 10")
