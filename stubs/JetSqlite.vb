@@ -38,7 +38,7 @@ Namespace JetSqlite
         Private Shared ReadOnly AccessSql As New Regex("'[^']*'|#([^#']*)#|&|\bTop\s+(\d+)\s+", RegexOptions.IgnoreCase)
         Private ReadOnly comando As New SqliteCommand
 
-        Public Shared Function Traduz(sql As String) As String
+        Private Shared Function Traduz(sql As String) As String
             Dim limite = ""
             Dim texto = AccessSql.Replace(sql,
                 Function(m)
