@@ -141,7 +141,7 @@ Partial Public Class ReporteObras
         Dim Fase As Integer
         Dim DataHoraInicio As Date
         numeroEmpregado = HttpContext.Current.Session.Item("NumeroEmpregado")
-        Emissor = Mid(row.Cells(2).Text, 1, 2)
+        Emissor = Val(row.Cells(2).Text)
         OrdemTrabalho = row.Cells(3).Text
         Oficina = row.Cells(5).Text
         Fase = CType(row.Cells(7).FindControl("dropFases"), DropDownList).SelectedValue

@@ -123,6 +123,23 @@ Public Class ReporteObrasTests
     End Sub
 
     <Fact>
+    Public Sub ConfirmarGuardaUmEmissorDeDoisDigitos()
+        Sql("DELETE FROM PontoObras WHERE NumeroEmpregado = 2")
+        Sql("INSERT INTO PlaneamentoObrasEmissores VALUES (12, 'Norte')")
+        Sql("INSERT INTO Obras VALUES (12, 201, 'SERR', 'Telheiro', 0)")
+        Sql("INSERT INTO PessoalObras VALUES (2, 12, 201, 'SERR')")
+        Try
+            AbrirGrelha("2")
+            Confirmar("1")
+            Assert.Equal({12L, 201L}, Sql("SELECT Emissor, OrdemTrabalho FROM PontoObras WHERE NumeroEmpregado = 2").Rows(0).ItemArray)
+        Finally
+            Sql("DELETE FROM PessoalObras WHERE Emissor = 12")
+            Sql("DELETE FROM Obras WHERE Emissor = 12")
+            Sql("DELETE FROM PlaneamentoObrasEmissores WHERE Emissor = 12")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AMesmaObraEFaseJaAbertaHojeDaUmaMensagem()
         AbrirEntradaDoEmpregado2(101, 3, Today)
         AbrirGrelha("2")
