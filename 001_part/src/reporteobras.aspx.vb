@@ -133,7 +133,7 @@ Partial Public Class ReporteObras
         Dim linha As Integer
         Dim sqlText As String
         Dim row As GridViewRow = sender.parent.parent
-        Dim oliva As Boolean
+        Dim registarPonto As Boolean
         Dim Emissor As Integer
         Dim numeroEmpregado As Long
         Dim OrdemTrabalho As Long
@@ -147,7 +147,7 @@ Partial Public Class ReporteObras
         Fase = CType(row.Cells(7).FindControl("dropFases"), DropDownList).SelectedValue
         DataHoraInicio = row.Cells(8).Text
 
-        oliva = True
+        registarPonto = True
         'Verificar se há uma obra aberta
         sqlText = "SELECT Top 1 PontoObras.Emissor, PontoObras.OrdemTrabalho, PontoObras.Oficina, PontoObras.Fase, PontoObras.NumeroEmpregado," & _
                   " PontoObras.Data, PontoObras.DataHoraInicio, PontoObras.NumeroHoras, PontoObras.DataHoraIniOriginal, PontoObras.DataHoraFimOriginal, PontoObras.NumHoras" & _
@@ -159,7 +159,7 @@ Partial Public Class ReporteObras
         t = RVirtual.DAL.OLEDB.LigacaoFastOLEDB.FastExecReader(sqlText)
         If t.Rows.Count <> 0 Then
             If DateDiff("n", t.Rows(0)("DataHoraInicio"), DataHoraInicio) = 0 Then
-                oliva = False
+                registarPonto = False
                 terminar(sender, e)
             Else
                 If DateDiff("d", t.Rows(0)("DataHoraInicio"), DataHoraInicio) < 1 Then
@@ -167,12 +167,12 @@ Partial Public Class ReporteObras
                         lblMsg.ForeColor = System.Drawing.Color.Blue
                         lblMsg.Text = "Já se encontra a trabalhar nesta Obra. Indicar outra obra ou tarefa."
                         lblMsg.Visible = True
-                        oliva = False
+                        registarPonto = False
                     End If
                 End If
             End If
         End If
-        If oliva Then
+        If registarPonto Then
             sqlText = "Insert Into PontoObras(Emissor, OrdemTrabalho, Oficina, Fase, NumeroEmpregado, Data," &
                       "DataHoraInicio, DataHoraIniOriginal, CodigoExtra)" &
                       " Values(" & Emissor &
