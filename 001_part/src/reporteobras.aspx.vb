@@ -39,7 +39,6 @@ Partial Public Class ReporteObras
         Dim t As System.Data.DataTable = New DataTable
         Dim linha As Integer
         Dim sqlText As String
-        Dim avgs(6) As String
         lblMsg.Visible = False
         Try
             linha = 1
@@ -130,7 +129,6 @@ Partial Public Class ReporteObras
 
     Protected Sub btnConfirmar_Click(sender As Object, e As EventArgs)
         Dim t As System.Data.DataTable = New DataTable
-        Dim linha As Integer
         Dim sqlText As String
         Dim row As GridViewRow = sender.parent.parent
         Dim registarPonto As Boolean
